@@ -1,0 +1,109 @@
+' The add-in's jobs, through its own code, with Outlook played by the stand-ins in stubs/.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class JobTests
+    Implements IDisposable
+
+    Private ReadOnly folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    Private ReadOnly custom As System.Array = New Object() {}
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("USERPROFILE", folder)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(folder, True)
+    End Sub
+
+    ' Outlook's mailbox, one appointment a line: folder|start|subject|all-day|reminder minutes|recurring
+    Private Sub Mailbox(ByVal ParamArray appointments() As String)
+        Dim file As String = Path.Combine(folder, "calendar.txt")
+        System.IO.File.WriteAllLines(file, appointments.Select(Function(line) line.Replace("|", vbTab)))
+        Environment.SetEnvironmentVariable("OUTLOOK_MAILBOX", file)
+    End Sub
+
+    <Fact>
+    Public Sub LoadAddsSyncButtonUnlessEmailOutlookRuns()
+        Dim app As Outlook.Application = CreateObject("Outlook.Application")
+        Dim exe As String = Path.Combine(Directory.CreateDirectory(Path.Combine(folder, "OUTLOO~1")).FullName, "OUTLOOK.EXE")
+        System.IO.File.Copy("/bin/sleep", exe)
+        Dim emailOutlook As Process = Process.Start(exe, "60")
+        Try
+            Call New MimeTra.Connect().OnConnection(app, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
+            Assert.Null(app.ActiveExplorer().CommandBars.Item("NorbeLio"))
+        Finally
+            emailOutlook.Kill()
+            emailOutlook.WaitForExit()
+        End Try
+
+        Call New MimeTra.Connect().OnConnection(app, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
+        Dim button As Microsoft.Office.Core.CommandBarButton = app.ActiveExplorer().CommandBars.Item("NorbeLio").FindControl(Tag:="cmdSyncUpTag")
+        Assert.Equal("NorbeLio &Sync", button.Caption)
+    End Sub
+
+    <Fact>
+    Public Sub SyncFillsLoginFromSavedProfileAndCancelEnds()
+        Dim profile As String = Directory.CreateDirectory(Path.Combine(folder, "Local Settings", "Application Data", "NorbeLio")).FullName
+        System.IO.File.WriteAllLines(Path.Combine(profile, "UserProfile.dat"), {"userName=ann", "multipleCal=True", "autoSubmit=False", "numEvents=2"})
+        Dim shown As MimeTra.frmLogin = Nothing
+        Dim timer As New Windows.Forms.Timer()
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   shown = Windows.Forms.Application.OpenForms.OfType(Of MimeTra.frmLogin)().Single()
+                                   shown.btnCancel.PerformClick()
+                               End Sub
+        timer.Start()
+        Call New MimeTra.Connect().cmdSyncUp_Click(Nothing, False)
+        Assert.Equal("ann", shown.userName)
+        Assert.True(shown.chkMultipleCal.Checked)
+        Assert.False(shown.chkAutoSubmit.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub CollectWritesFutureAppointmentsOfCalendar()
+        Mailbox("Calendar|2031-06-01 08:05|Flight|False|120|True", "Calendar|2020-01-01 10:00|Past|False||False",
+                "Work|2031-05-05 10:00|Review|False|30|False", "Calendar|2031-05-06 00:00|Holiday|True||False")
+        Dim addIn As New MimeTra.Connect()
+        Dim count As Integer
+        addIn.SOAPSerialize("ann", "AUTH1", False, count)
+        Assert.Equal(2, count)
+        Using file As FileStream = System.IO.File.OpenRead(Path.Combine(folder, "Local Settings", "Application Data", "NorbeLio", MimeTra.APPT_SOAP_FILE_NAME))
+            Dim events() As MimeTra.Connect.OutlookEvent = New Runtime.Serialization.Formatters.Soap.SoapFormatter().Deserialize(file)
+            Assert.Equal({"6/5/2031 9:00 0 False Holiday", "1/6/2031 8:05 120 True Flight"},
+                         events.Select(Function(e) e.day & "/" & e.month & "/" & e.year & " " & e.time & " " & e.pre_notify & " " & e.recurring & " " & e.desc))
+        End Using
+
+        Mailbox("Calendar|2020-01-01 10:00|Past|False||False")
+        addIn.SOAPSerialize("ann", "AUTH1", False, count)
+        Assert.Equal(0, count)
+    End Sub
+
+    <Fact>
+    Public Sub CollectFromPickedCalendarStopsOnCancel()
+        Mailbox("Calendar|2031-06-01 08:05|Flight|False|120|True", "Work|2031-05-05 10:00|Review|False|30|False")
+        Dim pick As String = "Work"
+        Dim timer As New Windows.Forms.Timer()
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   Dim dialog As Windows.Forms.Form = Windows.Forms.Application.OpenForms(0)
+                                   If pick Is Nothing Then
+                                       dialog.CancelButton.PerformClick()
+                                   Else
+                                       dialog.Controls.OfType(Of Windows.Forms.ListBox)().Single().SelectedItem = pick
+                                       dialog.AcceptButton.PerformClick()
+                                   End If
+                               End Sub
+        Dim addIn As New MimeTra.Connect()
+        Dim count As Integer
+        timer.Start()
+        addIn.SOAPSerialize("ann", "AUTH1", True, count)
+        Assert.Equal(1, count)
+        Assert.Contains("Review", System.IO.File.ReadAllText(Path.Combine(folder, "Local Settings", "Application Data", "NorbeLio", MimeTra.APPT_SOAP_FILE_NAME)))
+
+        pick = Nothing
+        timer.Start()
+        addIn.SOAPSerialize("ann", "AUTH1", True, count)
+        Assert.Equal(-1, count)
+    End Sub
+
+End Class
