@@ -227,8 +227,7 @@ Public Class Connect
         tmpstr2 = "</ns1:sendEvents>" & vbCrLf & "</SOAP-ENV:Body>" & vbCrLf
         SSOAP_msgstring = SSOAP_msgstring.Replace("</SOAP-ENV:Body>", tmpstr2)
 
-        nuSOAP_XMLhttpRequest.open("post", _
-                "http://www.calendar-sync.example/includes/nusoap/outlook_server_new.php/SOAP_Outlook_Import_Server", False)
+        nuSOAP_XMLhttpRequest.open("post", SOAP_SERVER_URL, False)
         nuSOAP_XMLhttpRequest.setRequestHeader("Content-Type", "text/xml")
 
         nuSOAP_XMLhttpRequest.setRequestHeader("SOAPAction", "sendEvents")

@@ -141,7 +141,7 @@ Public Class frmLogin
         "</SOAP-ENV:Envelope>"
 
 
-        XMLHTTPRequest.open("post", "http://www.syncservice.example/includes/nusoap/outlook_server_new.php/SOAP_Outlook_Import_Server", False)
+        XMLHTTPRequest.open("post", SOAP_SERVER_URL, False)
         XMLHTTPRequest.setRequestHeader("Content-Type", "text/xml")
         XMLHTTPRequest.setRequestHeader("SOAPAction", "authUser")
         XMLHTTPRequest.send(strXMLRequest)

@@ -1,4 +1,5 @@
-' The add-in's jobs, through its own code, with Outlook played by the stand-ins in stubs/.
+' The add-in's jobs, through its own code, with Outlook and the NorbeLio server played by the
+' stand-ins in stubs/.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class JobTests
@@ -21,6 +22,21 @@ Public Class JobTests
         System.IO.File.WriteAllLines(file, appointments.Select(Function(line) line.Replace("|", vbTab)))
         Environment.SetEnvironmentVariable("OUTLOOK_MAILBOX", file)
     End Sub
+
+    ' the NorbeLio server stand-in with the account ann:secret, reached as the proxy
+    Private Function StartServer() As Process
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Server.exe") & """ " & port & " ann:secret")
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Dim server As Process = Process.Start(info)
+        server.StandardOutput.ReadLine()
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+        Return server
+    End Function
 
     <Fact>
     Public Sub LoadAddsSyncButtonUnlessEmailOutlookRuns()
@@ -57,6 +73,32 @@ Public Class JobTests
         Assert.Equal("ann", shown.userName)
         Assert.True(shown.chkMultipleCal.Checked)
         Assert.False(shown.chkAutoSubmit.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub SignInAsksTheServer()
+        Dim server As Process = StartServer()
+        Try
+            Dim login As New MimeTra.frmLogin()
+            login.Show()
+            login.userName = "ann"
+            login.btnSync.PerformClick()
+            Assert.False(login.isAuthenticated)
+            Assert.Null(login.authResponse)
+
+            login.userPassword = "wrong"
+            login.btnSync.PerformClick()
+            Assert.False(login.isAuthenticated)
+            Assert.Equal("badauth", login.authResponse)
+
+            login.userPassword = "secret"
+            login.btnSync.PerformClick()
+            Assert.True(login.isAuthenticated)
+            Assert.Equal("signup", login.authResponse)
+            login.Close()
+        Finally
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>
@@ -104,6 +146,23 @@ Public Class JobTests
         timer.Start()
         addIn.SOAPSerialize("ann", "AUTH1", True, count)
         Assert.Equal(-1, count)
+    End Sub
+
+    <Fact>
+    Public Sub SendPostsEventsToServer()
+        Mailbox("Calendar|2031-05-04 14:30|Team meeting|False|15|True", "Calendar|2031-05-06 00:00|Holiday|True||False")
+        Dim server As Process = StartServer()
+        Try
+            Dim addIn As New MimeTra.Connect()
+            Dim count As Integer
+            addIn.SOAPSerialize("ann", "AUTH1", False, count)
+            Assert.True(addIn.PostSOAPMsg("AUTH1", True))
+            Assert.Equal("event for AUTH1, autosubmit True: 2031-5-4 14:30, notify 15, recurring true, Team meeting", server.StandardOutput.ReadLine())
+            Assert.Equal("event for AUTH1, autosubmit True: 2031-5-6 9:00, notify 0, recurring false, Holiday", server.StandardOutput.ReadLine())
+            Assert.False(addIn.PostSOAPMsg("", True))
+        Finally
+            server.Kill()
+        End Try
     End Sub
 
 End Class
