@@ -168,11 +168,11 @@ Public Class Connect
                 Exit Sub
             ElseIf authMsg = "signup" Then
                 MsgBox("NorbeLio Outlook Sync Plugin has not been activated. Please sign in with NorbeLio", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
-                System.Diagnostics.Process.Start(FR_SIGN_IN)
+                StartBrowser(FR_SIGN_IN)
                 Exit Sub
             ElseIf authMsg = "upgrade" Then
                 MsgBox("NorbeLio Outlook Sync Plugin should be upgraded to the latest version", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
-                System.Diagnostics.Process.Start(FR_UPGRADE.ToString() & "?uid=" & uName)
+                StartBrowser(FR_UPGRADE.ToString() & "?uid=" & uName)
                 Exit Sub
             End If
             frmLogin1.Show()
@@ -457,7 +457,7 @@ GetOut:
     Public Sub StartBrowserLoadEvents(ByVal authCode As String)
         Dim onLineAddress As String
         onLineAddress = OUTLOOK_LOAD_SERVER & "?action=import&auth_code=" & authCode
-        System.Diagnostics.Process.Start(onLineAddress)
+        StartBrowser(onLineAddress)
     End Sub
 
     ''' <summary>
@@ -466,7 +466,7 @@ GetOut:
     Public Sub StartBrowserAutoSubmitEvents(ByVal authCode As String)
         Dim onLineAddress As String
         onLineAddress = OUTLOOK_LOAD_SERVER & "?action=submit&auth_code=" & authCode
-        System.Diagnostics.Process.Start(onLineAddress)
+        StartBrowser(onLineAddress)
     End Sub
 
     <Serializable()> _

@@ -37,4 +37,13 @@ Module [Global]
     ' Maximum events for each Sync transaction
     Public Const MAX_EVENTS As Integer = 1000
 
+    ' Open a web address in the browser: the shell's default on Windows, xdg-open elsewhere
+    Public Sub StartBrowser(ByVal onLineAddress As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", onLineAddress)
+        Else
+            System.Diagnostics.Process.Start(onLineAddress)
+        End If
+    End Sub
+
 End Module

@@ -16,15 +16,13 @@ Public Class frmHelp
     Private Sub lnkRegister_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkRegister.LinkClicked
         '' Start a new Web browser process.
         Me.Close()
-        ' Process.Start is handed a web address, so the shell opens it with the default browser,
-        ' on .NET Framework's default of UseShellExecute True.
-        System.Diagnostics.Process.Start("http://www.norbelio.example/fr/outlook-plugin-register.php")
+        StartBrowser(FR_REGISTER)
     End Sub
     '//Help Site
     Private Sub lnkHelp_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkHelp.LinkClicked
         '' Start a new Web browser process.
         Me.Close()
-        System.Diagnostics.Process.Start("http://www.norbelio.example/fr/outlook-plugin-help.php")
+        StartBrowser(FR_HELP)
     End Sub
 
     Private Sub frmHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -154,7 +154,7 @@ Public Class frmLogin
 
     Private Sub lnkRegister_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkRegister.LinkClicked
         ' load the registration site
-        System.Diagnostics.Process.Start("http://www.syncservice.example/fr/outlook-plugin-register.php")
+        StartBrowser(FR_REGISTER)
     End Sub
 
     Private Sub pctHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pctHelp.Click

@@ -1,5 +1,5 @@
-' The add-in's jobs, through its own code, with Outlook and the NorbeLio server played by the
-' stand-ins in stubs/.
+' The add-in's jobs, through its own code, with Outlook, the NorbeLio server and the browser
+' played by the stand-ins in stubs/.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class JobTests
@@ -37,6 +37,29 @@ Public Class JobTests
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
         Return server
     End Function
+
+    ' a browser first on PATH that writes each address it opens to a log, whose path it gives
+    Private Function Browser() As String
+        Dim log As String = Path.Combine(folder, "opened.txt")
+        System.IO.File.WriteAllText(Path.Combine(folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & log & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(folder, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", folder & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return log
+    End Function
+
+    ' the n-th address that the browser opened, once it is there
+    Private Function Opened(ByVal log As String, ByVal n As Integer) As String
+        Dim deadline As Date = Now.AddSeconds(10)
+        Do Until (System.IO.File.Exists(log) AndAlso System.IO.File.ReadAllLines(log).Length >= n) OrElse Now > deadline
+            Threading.Thread.Sleep(50)
+        Loop
+        Return System.IO.File.ReadAllLines(log)(n - 1)
+    End Function
+
+    Private Sub Click(ByVal link As Windows.Forms.LinkLabel)
+        GetType(Windows.Forms.LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(link, {New Windows.Forms.LinkLabelLinkClickedEventArgs(New Windows.Forms.LinkLabel.Link())})
+    End Sub
 
     <Fact>
     Public Sub LoadAddsSyncButtonUnlessEmailOutlookRuns()
@@ -163,6 +186,33 @@ Public Class JobTests
         Finally
             server.Kill()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpShowsVersionAndOpensHelpPage()
+        Dim log As String = Browser()
+        Dim help As New MimeTra.frmHelp()
+        help.Show()
+        Assert.EndsWith("Version 1.2.1", help.lblPluginVersion.Text)
+        Assert.Contains("Warning: This program is protected by copyright law", help.txtCopyRight.Text)
+        Click(help.lnkHelp)
+        Assert.True(help.IsDisposed)
+        Assert.Equal(MimeTra.FR_HELP, Opened(log, 1))
+    End Sub
+
+    <Fact>
+    Public Sub RegisterAndEventPagesOpenInBrowser()
+        Dim log As String = Browser()
+        Dim login As New MimeTra.frmLogin()
+        login.Show()
+        Click(login.lnkRegister)
+        login.Close()
+        Assert.Equal(MimeTra.FR_REGISTER, Opened(log, 1))
+        Dim addIn As New MimeTra.Connect()
+        addIn.StartBrowserLoadEvents("AUTH1")
+        Assert.Equal(MimeTra.OUTLOOK_LOAD_SERVER & "?action=import&auth_code=AUTH1", Opened(log, 2))
+        addIn.StartBrowserAutoSubmitEvents("AUTH1")
+        Assert.Equal(MimeTra.OUTLOOK_LOAD_SERVER & "?action=submit&auth_code=AUTH1", Opened(log, 3))
     End Sub
 
 End Class
