@@ -88,7 +88,7 @@ Public Class JobTests
         Dim timer As New Windows.Forms.Timer()
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
-                                   shown = Windows.Forms.Application.OpenForms.OfType(Of MimeTra.frmLogin)().Single()
+                                   shown = Windows.Forms.Application.OpenForms.OfType(Of MimeTra.frmLogin)().Last()
                                    shown.btnCancel.PerformClick()
                                End Sub
         timer.Start()
@@ -150,7 +150,7 @@ Public Class JobTests
         Dim timer As New Windows.Forms.Timer()
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
-                                   Dim dialog As Windows.Forms.Form = Windows.Forms.Application.OpenForms(0)
+                                   Dim dialog As Windows.Forms.Form = Windows.Forms.Application.OpenForms(Windows.Forms.Application.OpenForms.Count - 1)
                                    If pick Is Nothing Then
                                        dialog.CancelButton.PerformClick()
                                    Else
