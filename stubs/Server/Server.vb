@@ -62,8 +62,9 @@ Module Server
             Case "sendEvents"
                 Dim authCode As String = Value(method, "authcode")
                 If authCode = "" Then Return Nothing
+                Dim autoSubmitFlag As String = Value(method, "autosubmitflag")
                 For Each item As Xml.XmlElement In method.SelectNodes("*/item")
-                    Console.WriteLine("event for " & authCode & ", autosubmit " & Value(method, "autosubmitflag") & ": " & _
+                    Console.WriteLine("event for " & authCode & ", autosubmit " & autoSubmitFlag & ": " & _
                         Value(item, "year") & "-" & Value(item, "month") & "-" & Value(item, "day") & " " & Value(item, "time") & _
                         ", notify " & Value(item, "pre_notify") & ", recurring " & Value(item, "recurring") & ", " & Value(item, "desc"))
                 Next
