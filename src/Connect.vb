@@ -74,8 +74,8 @@ Public Class Connect
                         Microsoft.Office.Core.MsoBarPosition.msoBarTop, _
                         Microsoft.Office.Core.MsoBarType.msoBarTypeNormal, _
                         Temporary:=False)
-                objControls = objToolbar.Controls
             End If
+            objControls = objToolbar.Controls
 
             ' Add FRSyncUp buttons if they are missing: cmdSyncUp
             myCmdBar = objExplorerCmdBars.Item("NorbeLio")

@@ -78,6 +78,16 @@ Public Class JobTests
         Call New MimeTra.Connect().OnConnection(app, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
         Dim button As Microsoft.Office.Core.CommandBarButton = app.ActiveExplorer().CommandBars.Item("NorbeLio").FindControl(Tag:="cmdSyncUpTag")
         Assert.Equal("NorbeLio &Sync", button.Caption)
+
+        ' the toolbar is there, its button is not; a timer closes the error box, if one comes
+        app.ActiveExplorer().CommandBars = New Microsoft.Office.Core.CommandBars()
+        app.ActiveExplorer().CommandBars.Add("NorbeLio")
+        Dim timer As New Windows.Forms.Timer()
+        AddHandler timer.Tick, Sub() Windows.Forms.Application.OpenForms(Windows.Forms.Application.OpenForms.Count - 1).Close()
+        timer.Start()
+        Call New MimeTra.Connect().OnConnection(app, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, custom)
+        timer.Dispose()
+        Assert.NotNull(app.ActiveExplorer().CommandBars.Item("NorbeLio").FindControl(Tag:="cmdSyncUpTag"))
     End Sub
 
     <Fact>
