@@ -55,8 +55,16 @@ Public Class frmLogin
             lblRegisterPrompt.Hide()
             lnkRegister.Hide()
             progressMsg = "Authenticating with NorbeLio..."
-            strAuthResponse = UserAuthenticationResponse()
-            If strAuthResponse = "badauth" Then
+            Try
+                strAuthResponse = UserAuthenticationResponse()
+            Catch ex As Exception
+                ' the server could not be reached: say why, and keep the dialog open
+                blnIsAuthenticated = False
+                progressMsg = ex.Message
+                Me.DialogResult = DialogResult.None
+                Exit Sub
+            End Try
+            If strAuthResponse = "badauth" Or strAuthResponse = "" Then
                 blnIsAuthenticated = False
             Else
                 blnIsAuthenticated = True
@@ -147,7 +155,8 @@ Public Class frmLogin
         XMLHTTPRequest.send(strXMLRequest)
         content = XMLHTTPRequest.responseText
         XMLResponse.loadXML(content)
-        UserAuthenticationResponse = XMLResponse.text
+        ' a fault or an error status is no answer
+        If XMLHTTPRequest.status = 200 Then UserAuthenticationResponse = XMLResponse.text
 
     End Function
 #End Region

@@ -5,6 +5,7 @@ Namespace MSXML
     Public Class XMLHTTPRequest
         Private request As Net.HttpWebRequest
         Private response As String
+        Private statusCode As Integer
 
         Public Sub open(ByVal bstrMethod As String, ByVal bstrUrl As String, Optional ByVal varAsync As Object = Nothing)
             request = CType(Net.WebRequest.Create(bstrUrl), Net.HttpWebRequest)
@@ -30,6 +31,7 @@ Namespace MSXML
                 ' an error status (a SOAP fault) still has its text
                 answer = ex.Response
             End Try
+            statusCode = CInt(CType(answer, Net.HttpWebResponse).StatusCode)
             Using reader As New IO.StreamReader(answer.GetResponseStream())
                 response = reader.ReadToEnd()
             End Using
@@ -38,6 +40,12 @@ Namespace MSXML
         Public ReadOnly Property responseText() As String
             Get
                 Return response
+            End Get
+        End Property
+
+        Public ReadOnly Property status() As Integer
+            Get
+                Return statusCode
             End Get
         End Property
     End Class
@@ -49,9 +57,15 @@ Namespace MSXML
     Public Class DOMDocument
         Private document As New Xml.XmlDocument()
 
+        ' False, and an empty document, where the text is not XML
         Public Function loadXML(ByVal bstrXML As String) As Boolean
-            document.LoadXml(bstrXML)
-            Return True
+            Try
+                document.LoadXml(bstrXML)
+                Return True
+            Catch ex As Xml.XmlException
+                document = New Xml.XmlDocument()
+                Return False
+            End Try
         End Function
 
         ' the document's text

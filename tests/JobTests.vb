@@ -25,10 +25,7 @@ Public Class JobTests
 
     ' the NorbeLio server stand-in with the account ann:secret, reached as the proxy
     Private Function StartServer() As Process
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port As Integer = FreePort()
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Server.exe") & """ " & port & " ann:secret")
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
@@ -36,6 +33,13 @@ Public Class JobTests
         server.StandardOutput.ReadLine()
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
         Return server
+    End Function
+
+    Private Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
     End Function
 
     ' a browser first on PATH that writes each address it opens to a log, whose path it gives
@@ -128,6 +132,29 @@ Public Class JobTests
             login.btnSync.PerformClick()
             Assert.True(login.isAuthenticated)
             Assert.Equal("signup", login.authResponse)
+
+            ' no server: the dialog stays, not signed in
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", FreePort())
+            login.btnSync.PerformClick()
+            Assert.False(login.isAuthenticated)
+            Assert.Equal(Windows.Forms.DialogResult.None, login.DialogResult)
+
+            ' a server that answers with a fault
+            Dim port As Integer = FreePort()
+            Dim faulty As New Net.HttpListener()
+            faulty.Prefixes.Add("http://*:" & port & "/")
+            faulty.Start()
+            faulty.BeginGetContext(Sub(result)
+                                       Dim response As Net.HttpListenerResponse = faulty.EndGetContext(result).Response
+                                       Dim fault() As Byte = Text.Encoding.UTF8.GetBytes("<Envelope><Body><Fault><faultcode>Server</faultcode></Fault></Body></Envelope>")
+                                       response.StatusCode = 500
+                                       response.OutputStream.Write(fault, 0, fault.Length)
+                                       response.Close()
+                                   End Sub, Nothing)
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+            login.btnSync.PerformClick()
+            faulty.Stop()
+            Assert.False(login.isAuthenticated)
             login.Close()
         Finally
             server.Kill()
