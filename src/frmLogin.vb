@@ -169,5 +169,6 @@ Public Class frmLogin
     Private Sub pctHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pctHelp.Click
         Dim myhelp As New frmHelp
         myhelp.ShowDialog()
+        myhelp.Dispose()
     End Sub
 End Class
