@@ -64,13 +64,13 @@ Public Class Connect
 
             ' Determine whether or not FRSyncUp toolbar exists
             For Each objToolbar In objExplorerCmdBars
-                bTemp = (objToolbar.Name = "NorbeLio")
+                bTemp = (objToolbar.Name = FR_TOOLBAR_NAME)
                 If bTemp Then Exit For
             Next objToolbar
 
             ' Add FRSyncUp toolbar if necessary
             If Not bTemp Then
-                objToolbar = objExplorerCmdBars.Add("NorbeLio", _
+                objToolbar = objExplorerCmdBars.Add(FR_TOOLBAR_NAME, _
                         Microsoft.Office.Core.MsoBarPosition.msoBarTop, _
                         Microsoft.Office.Core.MsoBarType.msoBarTypeNormal, _
                         Temporary:=False)
@@ -78,7 +78,7 @@ Public Class Connect
             objControls = objToolbar.Controls
 
             ' Add FRSyncUp buttons if they are missing: cmdSyncUp
-            myCmdBar = objExplorerCmdBars.Item("NorbeLio")
+            myCmdBar = objExplorerCmdBars.Item(FR_TOOLBAR_NAME)
             cmdSyncUp = myCmdBar.FindControl(Tag:="cmdSyncUpTag")
 
             If cmdSyncUp Is Nothing Then
@@ -163,14 +163,14 @@ Public Class Connect
             PutUserPropVal("multipleCal", isMultipleCal.ToString)
             PutUserPropVal("autoSubmit", isAutoSubmit.ToString)
 
-            If authMsg = "expired" Then
+            If authMsg = EXPIRED_AUTH_RESPONSE Then
                 MsgBox("Your NorbeLio Outlook Sync Plugin has expired. Please click ""OK"" to continue.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                 Exit Sub
-            ElseIf authMsg = "signup" Then
+            ElseIf authMsg = SIGNUP_AUTH_RESPONSE Then
                 MsgBox("NorbeLio Outlook Sync Plugin has not been activated. Please sign in with NorbeLio", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                 StartBrowser(FR_SIGN_IN)
                 Exit Sub
-            ElseIf authMsg = "upgrade" Then
+            ElseIf authMsg = UPGRADE_AUTH_RESPONSE Then
                 MsgBox("NorbeLio Outlook Sync Plugin should be upgraded to the latest version", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                 StartBrowser(FR_UPGRADE.ToString() & "?uid=" & uName)
                 Exit Sub
@@ -230,7 +230,7 @@ Public Class Connect
         nuSOAP_XMLhttpRequest.open("post", SOAP_SERVER_URL, False)
         nuSOAP_XMLhttpRequest.setRequestHeader("Content-Type", "text/xml")
 
-        nuSOAP_XMLhttpRequest.setRequestHeader("SOAPAction", "sendEvents")
+        nuSOAP_XMLhttpRequest.setRequestHeader("SOAPAction", SEND_EVENTS_SOAP_METHOD)
 
         nuSOAP_XMLhttpRequest.send(SSOAP_msgstring)
         SOutputText = nuSOAP_XMLhttpRequest.responseText
@@ -242,7 +242,7 @@ Public Class Connect
         DisposeObject(SReader)
         DisposeObject(xmlResp)
 
-        Return responseText = "ok"
+        Return responseText = SOAP_POST_CONFIRMATION
 
     End Function
 
@@ -261,7 +261,7 @@ Public Class Connect
         ' select user name to obtain multiple logins for the same user name
         strSyncUpFullPath = userSettingsPath & "NorbeLio"
         IO.Directory.CreateDirectory(strSyncUpFullPath)
-        strSyncUpFullPath = strSyncUpFullPath & "\OutlookAppointments_SOAP.xml" 'SOAP xml file
+        strSyncUpFullPath = strSyncUpFullPath & "\" & APPT_SOAP_FILE_NAME 'SOAP xml file
         If isMultipleCal Then
 PickFolder_SOAP:
             objFolder = objNameSpace.PickFolder
@@ -338,7 +338,7 @@ PickFolder_SOAP:
     Private Sub WriteUserProfile()
         Dim i As Integer
         IO.Directory.CreateDirectory(strUserProfilePath)
-        Dim strUserProfileFullPath As String = strUserProfilePath & "\UserProfile.dat"
+        Dim strUserProfileFullPath As String = strUserProfilePath & "\" & USER_PROFILE_FILE_NAME
         Dim fileWriter As New FileStream(strUserProfileFullPath, FileMode.Create, FileAccess.Write)
         Dim strWriter As New StreamWriter(fileWriter)
         For i = 0 To UBound(arrUserProperties)
@@ -350,7 +350,7 @@ PickFolder_SOAP:
     Private Sub ReadUserProfile()
         Dim i, equalsPos As Integer
         Dim lineItem As String
-        Dim strUserProfileFullPath As String = strUserProfilePath & "\UserProfile.dat"
+        Dim strUserProfileFullPath As String = strUserProfilePath & "\" & USER_PROFILE_FILE_NAME
         If Not File.Exists(strUserProfileFullPath) Then Exit Sub
         Dim SReader As StreamReader = File.OpenText(strUserProfileFullPath)
         i = 0

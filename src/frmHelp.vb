@@ -28,7 +28,7 @@ Public Class frmHelp
     Private Sub frmHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The designer's label text is a prefix ending in "Version ", so the number is appended,
         ' not assigned.
-        Me.lblPluginVersion.Text = Me.lblPluginVersion.Text & "1.2.1"
+        Me.lblPluginVersion.Text = Me.lblPluginVersion.Text & APP_VERSION
         ' The double vbCrLf leaves a blank line before the warning, and the multiline box wraps
         ' the long sentence.
         Me.txtCopyRight.Text = Me.txtCopyRight.Text & vbCrLf & vbCrLf & "Warning: This program is protected by copyright law and international treaties." & vbCrLf & "Unauthorized reproduction or distribution of this program, or any portion of it, may result in severe civil and criminal penalties, and will be prosecuted to the maximum extent under the law."

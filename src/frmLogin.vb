@@ -64,7 +64,7 @@ Public Class frmLogin
                 Me.DialogResult = DialogResult.None
                 Exit Sub
             End Try
-            If strAuthResponse = "badauth" Or strAuthResponse = "" Then
+            If strAuthResponse = BAD_AUTH_RESPONSE Or strAuthResponse = "" Then
                 blnIsAuthenticated = False
             Else
                 blnIsAuthenticated = True
@@ -131,7 +131,7 @@ Public Class frmLogin
         Dim content As String
         Dim XMLHTTPRequest As MSXML.XMLHTTPRequest = New MSXML.XMLHTTPRequest
         XMLResponse = New MSXML.DOMDocument
-        strUserAgent = "Outlook Plugin/1.2.1"
+        strUserAgent = "Outlook Plugin/" & APP_VERSION
         strXMLRequest = "<?xml version=""1.0"" encoding=""utf-8""?>" & vbCrLf & _
         "<SOAP-ENV:Envelope xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" " & _
         "xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" " & _
@@ -151,7 +151,7 @@ Public Class frmLogin
 
         XMLHTTPRequest.open("post", SOAP_SERVER_URL, False)
         XMLHTTPRequest.setRequestHeader("Content-Type", "text/xml")
-        XMLHTTPRequest.setRequestHeader("SOAPAction", "authUser")
+        XMLHTTPRequest.setRequestHeader("SOAPAction", AUTH_USER_SOAP_METHOD)
         XMLHTTPRequest.send(strXMLRequest)
         content = XMLHTTPRequest.responseText
         XMLResponse.loadXML(content)
