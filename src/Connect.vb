@@ -51,7 +51,7 @@ Public Class Connect
 
         Dim bTemp As Boolean
         Dim lastError As Integer
-        Dim objExplorerCmdBars, objToolbar, objControls, objButton As Object
+        Dim objExplorerCmdBars, objToolbar, objControls As Object
         Dim myCmdBar As Microsoft.Office.Core.CommandBar
 
         Try
@@ -94,7 +94,7 @@ Public Class Connect
                 End With
             End If
             ' Set the command bar's visible property to True
-            objToolbar.Visible() = True
+            objToolbar.Visible = True
 
         Catch ex As Exception
 
@@ -103,7 +103,6 @@ Public Class Connect
 
         End Try
 
-        DisposeObject(objButton)
         DisposeObject(objControls)
         DisposeObject(objToolbar)
         DisposeObject(objExplorerCmdBars)
@@ -172,15 +171,15 @@ Public Class Connect
                 Exit Sub
             ElseIf authMsg = UPGRADE_AUTH_RESPONSE Then
                 MsgBox("NorbeLio Outlook Sync Plugin should be upgraded to the latest version", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
-                StartBrowser(FR_UPGRADE.ToString() & "?uid=" & uName)
+                StartBrowser(FR_UPGRADE & "?uid=" & uName)
                 Exit Sub
             End If
             frmLogin1.Show()
             frmLogin1.Cursor = Windows.Forms.Cursors.WaitCursor
-            frmLogin1.progressMsg() = "Saving events in XML document..."
+            frmLogin1.progressMsg = "Saving events in XML document..."
             SOAPSerialize(uName, authMsg, isMultipleCal, numEventsSaved)
             If numEventsSaved > 0 Then
-                frmLogin1.progressMsg() = "Sending events to NorbeLio..."
+                frmLogin1.progressMsg = "Sending events to NorbeLio..."
                 If PostSOAPMsg(authMsg, isAutoSubmit) Then
                     frmLogin1.Cursor = Windows.Forms.Cursors.Default
                     MsgBox(numEventsSaved & " events sent to NorbeLio", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
@@ -275,7 +274,7 @@ PickFolder_SOAP:
                 DisposeObject(objExplorer)
                 DisposeObject(objApp)
                 Exit Sub
-            ElseIf objFolder.DefaultItemType() <> Outlook.OlItemType.olAppointmentItem Then
+            ElseIf objFolder.DefaultItemType <> Outlook.OlItemType.olAppointmentItem Then
                 MsgBox("Please pick Calendar folder", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
                 GoTo PickFolder_SOAP
             End If
@@ -427,7 +426,7 @@ PickFolder_SOAP:
             ' using the GetText method.
 
             'GetText(ByVal textFormat As System.Management.TextFormat) Gets a string in the given format containing all the property values exposed to the caller
-            strProcess = oProcess.GetText(TextFormat.Mof).ToString
+            strProcess = oProcess.GetText(TextFormat.Mof)
             intPstart = InStr(strProcess, "ExecutablePath = ")
             strExePath = strProcess.Substring(intPstart)
             rstProcess = InStr(strExePath, "OUTLOOK.EXE") > 0 And InStr(strExePath, "~") > 0
