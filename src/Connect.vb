@@ -49,7 +49,7 @@ Public Class Connect
 
     Public Sub CreateFlashReminderToolbar()
 
-        Dim bTemp As Boolean
+        Dim bToolbarFound As Boolean
         Dim lastError As Integer
         Dim objExplorerCmdBars, objToolbar, objControls As Object
         Dim myCmdBar As Microsoft.Office.Core.CommandBar
@@ -64,12 +64,12 @@ Public Class Connect
 
             ' Determine whether or not FRSyncUp toolbar exists
             For Each objToolbar In objExplorerCmdBars
-                bTemp = (objToolbar.Name = FR_TOOLBAR_NAME)
-                If bTemp Then Exit For
+                bToolbarFound = (objToolbar.Name = FR_TOOLBAR_NAME)
+                If bToolbarFound Then Exit For
             Next objToolbar
 
             ' Add FRSyncUp toolbar if necessary
-            If Not bTemp Then
+            If Not bToolbarFound Then
                 objToolbar = objExplorerCmdBars.Add(FR_TOOLBAR_NAME, _
                         Microsoft.Office.Core.MsoBarPosition.msoBarTop, _
                         Microsoft.Office.Core.MsoBarType.msoBarTypeNormal, _
@@ -213,18 +213,18 @@ Public Class Connect
         Dim xmlResp As MSXML.DOMDocument = New MSXML.DOMDocumentClass()
 
         SReader = File.OpenText(strSyncUpFullPath)
-        Dim tmpstr2, tmpstr1, SSOAP_msgstring As String
+        Dim strBodyEnd, strBodyStart, SSOAP_msgstring As String
         SSOAP_msgstring = SReader.ReadToEnd()
         SReader.Close()
 
-        tmpstr1 = "<SOAP-ENV:Body>" & vbCrLf & "<ns1:sendEvents xmlns:ns1=""" & "urn:SOAP_Outlook_Import_Server"">" & _
+        strBodyStart = "<SOAP-ENV:Body>" & vbCrLf & "<ns1:sendEvents xmlns:ns1=""urn:SOAP_Outlook_Import_Server"">" & _
         vbCrLf & "<authcode>" & authCode & "</authcode>" & _
         vbCrLf & "<autosubmitflag>" & autoSubmitFlag.ToString & "</autosubmitflag>" & _
         vbCrLf
-        SSOAP_msgstring = SSOAP_msgstring.Replace("<SOAP-ENV:Body>", tmpstr1)
+        SSOAP_msgstring = SSOAP_msgstring.Replace("<SOAP-ENV:Body>", strBodyStart)
 
-        tmpstr2 = "</ns1:sendEvents>" & vbCrLf & "</SOAP-ENV:Body>" & vbCrLf
-        SSOAP_msgstring = SSOAP_msgstring.Replace("</SOAP-ENV:Body>", tmpstr2)
+        strBodyEnd = "</ns1:sendEvents>" & vbCrLf & "</SOAP-ENV:Body>" & vbCrLf
+        SSOAP_msgstring = SSOAP_msgstring.Replace("</SOAP-ENV:Body>", strBodyEnd)
 
         nuSOAP_XMLhttpRequest.open("post", SOAP_SERVER_URL, False)
         nuSOAP_XMLhttpRequest.setRequestHeader("Content-Type", "text/xml")
